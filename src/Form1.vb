@@ -85,6 +85,9 @@ Public Class Form1
 			once = Not once
 
 			TB_Server.Text     = My.Settings.Server
+			' An empty setting leaves the box unchanged and raises no TextChanged, so the
+			' handler is run here to fall back to the local computer.
+			TB_Server_TextChanged(TB_Server, EventArgs.Empty)
 			TB_UserDomain.Text = My.Settings.UserDomain
 			TB_Username.Text   = My.Settings.UserName
 		End If
