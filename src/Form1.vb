@@ -37,7 +37,7 @@ Public Class Form1
 	Private JobInfosUnfiltered As New List(Of JobInfoClass)
 	Private JobInfosFiltered As New List(Of JobInfoClass)
 	''' <summary>
-	''' These start at opposite extremes, so the first record read sets both.
+	''' Each fetch sets these to opposite extremes, so the first record read sets both.
 	''' </summary>
 	Private OldestRecordInLog As DateTime = DateTime.MaxValue
 	Private NewestRecordInLog As DateTime = DateTime.MinValue
@@ -154,6 +154,8 @@ Public Class Form1
 
 		Working(True)
 		JobInfosUnfiltered.Clear()
+		OldestRecordInLog = DateTime.MaxValue
+		NewestRecordInLog = DateTime.MinValue
 		LBL_RecordsFromLog.Text = "-"
 
 		Try
