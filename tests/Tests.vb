@@ -1,7 +1,5 @@
 ' Plain runner: starts the real Form1 under Xvfb, clicks its buttons and checks what it shows.
 ' Run from the project's root with PRINTUSAGE_EVTLOG pointing at stubs/eventlog.
-Imports System.Reflection
-Imports PrintUsage
 
 Module Tests
 	ReadOnly Settings As PrintUsage.My.MySettings = PrintUsage.My.Settings
