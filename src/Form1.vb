@@ -153,17 +153,19 @@ Public Class Form1
 		End If
 
 		Working(True)
+		FetchEvents.Enabled = False
 		JobInfosUnfiltered.Clear()
 		OldestRecordInLog = DateTime.MaxValue
 		NewestRecordInLog = DateTime.MinValue
 		LBL_RecordsFromLog.Text = "-"
 
+		Dim els As EventLogSession = Nothing
 		Try
 			' The XPath filter asks the log service for event ID 307 only.
 			Dim query As New EventLogQuery("Microsoft-Windows-PrintService/Operational", PathType.LogName, "*[System/EventID=307]")
 			If Not LocalServer Then
 				' Without this session the query runs against the local log.
-				Dim els As New EventLogSession(TB_Server.Text.Trim(), TB_UserDomain.Text.Trim(), TB_Username.Text.Trim(), Password, SessionAuthentication.Default)
+				els = New EventLogSession(TB_Server.Text.Trim(), TB_UserDomain.Text.Trim(), TB_Username.Text.Trim(), Password, SessionAuthentication.Default)
 				query.Session = els
 			End If
 
@@ -232,12 +234,14 @@ Public Class Form1
 		Catch Ex As Exception
 			MsgBox(Ex.Message)
 		End Try
+		If els IsNot Nothing Then els.Dispose()
 
 		' The beep and the TopMost toggle bring the window to the front when the fetch ends.
 		Console.Beep(2000,250)
 		TopMost = True
 		TopMost = False
 
+		FetchEvents.Enabled = True
 		Working(False)
 	End Sub
 	''' <summary>
@@ -426,7 +430,7 @@ Public Class Form1
 #End Region
 
 	''' <summary>
-	''' Only the title shows the busy state; nothing is disabled while working.
+	''' The title shows the busy state; only a fetch disables its own button while it reads.
 	''' </summary>
 	Private Sub Working(Yes As Boolean)
 		If Yes Then

@@ -19,9 +19,12 @@ Namespace Global.System.Diagnostics.Eventing.Reader
 	End Enum
 
 	Public Class EventLogSession
+		Implements IDisposable
 		Friend ReadOnly Server As String
 		Public Sub New(server As String, domain As String, user As String, password As SecureString, logOnType As SessionAuthentication)
 			Me.Server = server
+		End Sub
+		Public Sub Dispose() Implements IDisposable.Dispose
 		End Sub
 	End Class
 

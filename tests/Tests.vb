@@ -73,6 +73,26 @@ Module Tests
 		Check(0, Messages(AddressOf F.FetchEvents.PerformClick).Count, "messages")
 		Return F
 	End Function
+	Private Function Job(Name As String, Bytes As String) As String
+		Return "<Event><System><EventID>307</EventID><TimeCreated SystemTime=""2026-12-20T09:00:00Z""/><Channel>Microsoft-Windows-PrintService/Operational</Channel></System>" &
+			"<UserData><DocumentPrinted><Param1>1</Param1><Param2>" & Name & "</Param2><Param3>eve</Param3><Param4>PC</Param4><Param5>P1</Param5><Param6>USB001</Param6><Param7>" & Bytes & "</Param7><Param8>3</Param8></DocumentPrinted></UserData></Event>"
+	End Function
+
+	''' <summary>
+	''' Runs Act with this computer's log holding only the given events.
+	''' </summary>
+	Private Sub WithLocalLog(Events As String, Act As Action)
+		Dim Folder As String = Path.Combine(Path.GetTempPath(), "printusage-log")
+		Directory.CreateDirectory(Folder)
+		File.WriteAllText(Path.Combine(Folder, "localhost.xml"), "<Events>" & Events & "</Events>")
+		Dim Logs As String = Environment.GetEnvironmentVariable("PRINTUSAGE_EVTLOG")
+		Environment.SetEnvironmentVariable("PRINTUSAGE_EVTLOG", Folder)
+		Try
+			Act()
+		Finally
+			Environment.SetEnvironmentVariable("PRINTUSAGE_EVTLOG", Logs)
+		End Try
+	End Sub
 #End Region
 
 	Public Sub StartShowsThisComputerAndOpensLoginForAnother()
@@ -160,19 +180,21 @@ Module Tests
 	End Sub
 
 	Public Sub BadCountIsReportedAndTheJobKept()
-		Dim Folder As String = Path.Combine(Path.GetTempPath(), "printusage-bad")
-		Directory.CreateDirectory(Folder)
-		File.WriteAllText(Path.Combine(Folder, "localhost.xml"), "<Events><Event><System><EventID>307</EventID><TimeCreated SystemTime=""2026-12-20T09:00:00Z""/><Channel>Microsoft-Windows-PrintService/Operational</Channel></System>" &
-			"<UserData><DocumentPrinted><Param1>1</Param1><Param2>Odd</Param2><Param3>eve</Param3><Param4>PC</Param4><Param5>P1</Param5><Param6>USB001</Param6><Param7>n/a</Param7><Param8>3</Param8></DocumentPrinted></UserData></Event></Events>")
-		Dim Logs As String = Environment.GetEnvironmentVariable("PRINTUSAGE_EVTLOG")
-		Environment.SetEnvironmentVariable("PRINTUSAGE_EVTLOG", Folder)
-		Try
+		WithLocalLog(Job("Odd", "n/a"), Sub()
 			Using F As Form1 = Start(Environment.MachineName)
 				Check(1, Messages(AddressOf F.FetchEvents.PerformClick).Count, "messages")
 				Check("Jobs: 1, Pages: 3, Bytes: 0, PassTroughs(SAP): 0", F.LBL_StatsForLV.Text, "stats")
 			End Using
-		Finally
-			Environment.SetEnvironmentVariable("PRINTUSAGE_EVTLOG", Logs)
-		End Try
+		End Sub)
+	End Sub
+
+	Public Sub SecondFetchDuringALongReadIsIgnored()
+		WithLocalLog(String.Concat(Enumerable.Repeat(Job("Big", "100"), 1001)), Sub()
+			Using F As Form1 = Start(Environment.MachineName)
+				F.BeginInvoke(New Action(AddressOf F.FetchEvents.PerformClick))
+				Messages(AddressOf F.FetchEvents.PerformClick)
+				Check(1001, F.LV.Items.Count, "rows")
+			End Using
+		End Sub)
 	End Sub
 End Module
