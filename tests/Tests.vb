@@ -73,6 +73,7 @@ Module Tests
 		Check(0, Messages(AddressOf F.FetchEvents.PerformClick).Count, "messages")
 		Return F
 	End Function
+
 	Private Function Job(Name As String, Bytes As String) As String
 		Return "<Event><System><EventID>307</EventID><TimeCreated SystemTime=""2026-12-20T09:00:00Z""/><Channel>Microsoft-Windows-PrintService/Operational</Channel></System>" &
 			"<UserData><DocumentPrinted><Param1>1</Param1><Param2>" & Name & "</Param2><Param3>eve</Param3><Param4>PC</Param4><Param5>P1</Param5><Param6>USB001</Param6><Param7>" & Bytes & "</Param7><Param8>3</Param8></DocumentPrinted></UserData></Event>"
