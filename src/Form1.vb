@@ -51,7 +51,7 @@ Public Class Form1
 		'
 		'   In the form Text - for info.
 		'
-		LBL_RecordsFromLog.Text = "Release build: 2026-12-11"
+		LBL_RecordsFromLog.Text = GetBuildInfo
 
 		hFileSystem.SetStartMenuLinkLazyCat(True, True) 'Therefore no matter the name of the .exe, or the map it's in, a link will be made in start menu.
 
